@@ -54,8 +54,13 @@ Public Class Board
 
     End Sub
 
+    ''' <summary>
+    ''' Reads a file as getBoardData writes it; squares with no piece line stay empty.
+    ''' </summary>
     Public Sub New(ByVal file As String)
-
+        For Each p As System.Xml.Linq.XElement In System.Xml.Linq.XElement.Load(file).Elements("piece")
+            setPiece(CInt(p.@row), CInt(p.@col), p.@color, p.@type)
+        Next
     End Sub
 
 #End Region

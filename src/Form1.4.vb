@@ -100,7 +100,7 @@ Partial Public Class Form1
                     Dim CurOpp As BluetoothAddress = BTOpponent
                     BTOpponent = BTOpponentInvite
                     Dim strMsg As String
-                    strMsg = ""
+                    strMsg = Chr(3) + Chr(3) + Chr(3) + Chr(3) + BluetoothRadio.PrimaryRadio.Name
                     DenyInvitation(strMsg)
                     BTOpponent = CurOpp
 
@@ -128,7 +128,7 @@ Partial Public Class Form1
                     CurRadio = BluetoothRadio.PrimaryRadio
 
                     Dim strMsg As String
-                    strMsg = "" + Chr(msgInviterColour) + CurRadio.Name
+                    strMsg = Chr(1) + Chr(2) + Chr(1) + Chr(msgInviterColour) + CurRadio.Name
 
                     If AcceptInvitation(strMsg) Then
                         BTOpponentDisplayname = BTmsgstr.Substring(4)
@@ -146,7 +146,7 @@ Partial Public Class Form1
 
                     BTOpponent = BTOpponentInvite
                     Dim strMsg As String
-                    strMsg = "" + CurRadio.Name
+                    strMsg = Chr(3) + Chr(3) + Chr(3) + Chr(3) + CurRadio.Name
 
                     DenyInvitation(strMsg)
                     BTOpponent = CurOpp
@@ -185,7 +185,7 @@ Partial Public Class Form1
 
                     BTOpponent = BTOpponentInvite
                     Dim strMsg As String
-                    strMsg = "" + CurRadio.Name
+                    strMsg = Chr(4) + Chr(4) + Chr(4) + Chr(4) + CurRadio.Name
 
                     DenyInvitation(strMsg)
                     BTOpponent = CurOpp
@@ -223,10 +223,9 @@ Partial Public Class Form1
         End While
     End Sub
 
-    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         listening = False
-        btListener.Stop()
-        Application.Exit()
+        If Not btListener Is Nothing Then btListener.Stop()
     End Sub
 
 
@@ -623,7 +622,7 @@ Partial Public Class Form1
             pawnType = "0"
         End If
 
-        Dim msg As String = "" + _
+        Dim msg As String = Chr(2) + Chr(2) + Chr(2) + Chr(2) + _
                                     CStr(beforeRow) + _
                                     CStr(beforeCol) + _
                                     CStr(afterRow) + _
@@ -810,6 +809,7 @@ Partial Public Class Form1
     Private Sub btnUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUndo.Click
         If highlightOn = True Then
             unhighlightClickedPiece(beforeRow, beforeCol, board.getPieceType(beforeRow, beforeCol))
+            highlightOn = False
         End If
         undoMove()
 

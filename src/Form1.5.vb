@@ -275,10 +275,10 @@ Partial Public Class Form1
                         btnUndo.Enabled = True
                     End If
                     ' When movePiece returns False the move did not happen, and turn stays with
-                    ' the same side.
+                    ' the same side. After a BT move the board waits disabled for the reply.
                     If (movePiece(beforeRow, beforeCol, row, col) = True) Then
                         toggleTurn()
-                        enableBoard()
+                        If Not IsBluetoothGame Then enableBoard()
                     Else
                         ' A refused promotion turns the piece back into a pawn and drops the entry
                         ' just added.
@@ -346,7 +346,7 @@ Partial Public Class Form1
                     End If
                     If (movePiece(beforeRow, beforeCol, row, col) = True) Then
                         toggleTurn()
-                        enableBoard()
+                        If Not IsBluetoothGame Then enableBoard()
                     Else
                         If wasPromoted = True Then
                             board.promotePawn(beforeRow, beforeCol, "Pawn", turn)

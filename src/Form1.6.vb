@@ -14,7 +14,7 @@ Partial Public Class Form1
     'The following are the "cursor" variables:
 
 #Region "  BT Menu Items  "
-    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBTBlack.Click
+    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBTBlack.Click, mnuBTWhite.Click
         If GameInProgress = True Then
             If MsgBox("Abandon current game in progress?", vbYesNo Or vbQuestion, "Confirm") = vbNo Then Exit Sub
         End If
@@ -41,7 +41,7 @@ Partial Public Class Form1
                 End If
 
             Else
-                invitationProc(False)
+                invitationProc(sender Is mnuBTWhite)
             End If
 
         End If
@@ -90,7 +90,7 @@ Partial Public Class Form1
         DirectCast(GUISquares.Item(CurRow * 8 + CurCol + 1), System.Windows.Forms.Panel).Refresh()
     End Sub
 
-    Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         'Handle keyboard input and move the cursor accordingly.
         If ShowCursor = True Then
             prevRow = CurRow
