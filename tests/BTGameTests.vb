@@ -16,6 +16,7 @@ Public Class BTGameTests
     Public Sub New()
         Environment.SetEnvironmentVariable("BLUETOOTH_ADDRESS", Alpha.ToString("X12"))
         Environment.SetEnvironmentVariable("BLUETOOTH_NAME", "alpha")
+        BluetoothRadio.PrimaryRadio.Mode = RadioMode.PowerOff 'as at each start of the program
         f = Open()
         betaRadio.Start()
         f.checkboxOnBT.CheckState = CheckState.Checked

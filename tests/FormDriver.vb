@@ -48,15 +48,19 @@ Friend Module FormDriver
     ''' </summary>
     Public Sub Answer(ByVal ParamArray answers() As Action(Of Form))
         Dim t As New Timer With {.Interval = 50}
-        Dim answered As New List(Of Form)
+        Dim seen As New List(Of Form), answered As New List(Of Form)
         AddHandler t.Tick, Sub()
                                For Each w As Form In Application.OpenForms
-                                   If Not TypeOf w Is Form1 AndAlso w.Visible AndAlso Not answered.Contains(w) Then
+                                   If TypeOf w Is Form1 OrElse Not w.Visible OrElse answered.Contains(w) Then Continue For
+                                   'A window is answered on the tick after it shows, once its buttons are there.
+                                   If Not seen.Contains(w) Then
+                                       seen.Add(w)
+                                   Else
                                        answered.Add(w)
                                        If answered.Count = answers.Length Then t.Stop()
                                        answers(answered.Count - 1)(w)
-                                       Exit For
                                    End If
+                                   Exit For
                                Next
                            End Sub
         t.Start()
@@ -84,11 +88,12 @@ Friend Module FormDriver
     ''' </summary>
     Public Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
         Dim until As Date = Date.Now.AddSeconds(10)
-        While Not condition() And Date.Now < until
+        Do Until condition()
+            If Date.Now > until Then Return False
             Application.DoEvents()
             Threading.Thread.Sleep(10)
-        End While
-        Return condition()
+        Loop
+        Return True
     End Function
 
     Public Function Pixel(ByVal square As Panel, ByVal x As Integer, ByVal y As Integer) As Drawing.Color

@@ -8,6 +8,7 @@ Public Class SoloGameTests
 
     Public Sub New()
         Environment.SetEnvironmentVariable("BLUETOOTH_ADDRESS", Nothing)
+        gameExists = False 'as at each start of the program
         f = Open()
     End Sub
 
