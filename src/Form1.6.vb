@@ -91,8 +91,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        'Handle keyboard input and move the cursor accordingly.
-        If ShowCursor = True Then
+        'Handle keyboard input and move the cursor accordingly, once a game has started.
+        If ShowCursor = True And gameExists Then
             prevRow = CurRow
             prevCol = CurCol
             If IsPlayingWhite Then

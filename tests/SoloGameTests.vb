@@ -131,6 +131,7 @@ Public Class SoloGameTests
 
     <Fact>
     Public Sub CursorKeysMoveAsSeenOnScreenAndEnterTaps()
+        f.Press(Keys.Right, Keys.Enter) 'before any game they do nothing
         f.mnuSolo.PerformClick()
         Assert.Equal(Drawing.Color.Yellow.ToArgb(), Pixel(f.Panel0, 0, 0).ToArgb())
         f.Press(Keys.Right, Keys.Right, Keys.Right, Keys.Right, Keys.Up, Keys.Enter, Keys.Up, Keys.Up, Keys.Enter)
