@@ -29,11 +29,12 @@ Namespace InTheHand.Net
 
     Public Class BluetoothEndPoint
         Public ReadOnly Address As BluetoothAddress
-        Public ReadOnly Service As Guid
 
+        ''' <summary>
+        ''' The service is not needed: each radio has one port, where the program listens.
+        ''' </summary>
         Public Sub New(ByVal address As BluetoothAddress, ByVal service As Guid)
             Me.Address = address
-            Me.Service = service
         End Sub
     End Class
 End Namespace
