@@ -23,7 +23,9 @@ Partial Public Class Form1
                 btClient = New BluetoothClient
                 btClient.Connect(New BluetoothEndPoint(BTOpponent, ServiceName))
             Catch SockEx As System.Net.Sockets.SocketException
-                '******** cannot resolve error - do we retry? ********
+                ' A client that failed to connect is dropped, so the loop tries again with a new one.
+                If Not btClient Is Nothing Then btClient.Close()
+                btClient = Nothing
                 If RetryCnt >= NumRetries Then
                     Throw SockEx
                 End If
@@ -70,6 +72,8 @@ Partial Public Class Form1
             BTOpponentInvite = BTOppEndPt.Address
 
         Catch ex As Exception
+            ' Nothing was received, so the receive loop must not process the previous message again.
+            BTmsgstr = ""
             If listening Then
                 MsgBox("Unable to receive message...", MsgBoxStyle.OkOnly, Nothing)
             End If
@@ -788,7 +792,7 @@ Partial Public Class Form1
 
         board.movePiece(beforeRow, beforeCol, afterRow, afterCol, board.getPieceType(beforeRow, beforeCol), turn)
         clearImage(beforeRow, beforeCol)
-        setImage(afterRow, afterCol, board.getPieceType(beforeRow, beforeCol))
+        setImage(afterRow, afterCol, board.getPieceType(afterRow, afterCol))
         Return True
 
     End Function

@@ -203,7 +203,7 @@ Partial Public Class Form1
                              board.getPieceType(beforeRow, beforeCol), _
                              turn)
         clearImage(beforeRow, beforeCol)
-        setImage(afterRow, afterCol, board.getPieceType(beforeRow, beforeCol))
+        setImage(afterRow, afterCol, board.getPieceType(afterRow, afterCol))
 
 
     End Sub
@@ -280,12 +280,12 @@ Partial Public Class Form1
                         toggleTurn()
                         If Not IsBluetoothGame Then enableBoard()
                     Else
-                        ' A refused promotion turns the piece back into a pawn and drops the entry
-                        ' just added.
+                        ' A refused promotion turns the piece back into a pawn, and the entry just
+                        ' added is dropped.
                         If wasPromoted = True Then
                             board.promotePawn(beforeRow, beforeCol, "Pawn", turn)
-                            history.Remove(history.Count)
                         End If
+                        history.Remove(history.Count)
                         If ShowCursor Then
                             ' The cursor returns to the selected piece's square, and the tapped
                             ' square is repainted without it.
@@ -350,8 +350,8 @@ Partial Public Class Form1
                     Else
                         If wasPromoted = True Then
                             board.promotePawn(beforeRow, beforeCol, "Pawn", turn)
-                            history.Remove(history.Count)
                         End If
+                        history.Remove(history.Count)
                         If ShowCursor Then
                             CurRow = beforeRow
                             CurCol = beforeCol
@@ -417,15 +417,17 @@ Partial Public Class Form1
         Dim G As Graphics
         B = New Bitmap(squaresize, squaresize)
         G = Graphics.FromImage(B)
-        G.FillRectangle(New SolidBrush(pnl.BackColor), 0, 0, pnl.Width, pnl.Height)
+        Using br As New SolidBrush(pnl.BackColor)
+            G.FillRectangle(br, 0, 0, pnl.Width, pnl.Height)
+        End Using
 
         'DRAW YELLOW RECTANGLE AROUND CURSORED CELL 
         If CurRow = tr And CurCol = tc And ShowCursor Then
             ' Three nested 1-pixel rectangles make a 3-pixel yellow border. DrawRectangle covers
             ' width + 1 pixels, hence Width - 1 for the outer ring.
-            G.DrawRectangle(New Pen(Color.Yellow), 0, 0, pnl.Width - 1, pnl.Height - 1)
-            G.DrawRectangle(New Pen(Color.Yellow), 1, 1, pnl.Width - 3, pnl.Height - 3)
-            G.DrawRectangle(New Pen(Color.Yellow), 2, 2, pnl.Width - 5, pnl.Height - 5)
+            G.DrawRectangle(Pens.Yellow, 0, 0, pnl.Width - 1, pnl.Height - 1)
+            G.DrawRectangle(Pens.Yellow, 1, 1, pnl.Width - 3, pnl.Height - 3)
+            G.DrawRectangle(Pens.Yellow, 2, 2, pnl.Width - 5, pnl.Height - 5)
         End If
         If Not bm Is Nothing Then
             Dim imgAttr As New Imaging.ImageAttributes()
@@ -436,17 +438,21 @@ Partial Public Class Form1
             ' Drawn after the cursor, so on a cell with both, the outer two rings are red and only
             ' the innermost stays yellow. Red appears only on squares that have a piece image.
             If HighlightedCell(tr, tc) = True Then
-                G.DrawRectangle(New Pen(Color.Red), 0, 0, pnl.Width - 1, pnl.Height - 1)
-                G.DrawRectangle(New Pen(Color.Red), 1, 1, pnl.Width - 3, pnl.Height - 3)
+                G.DrawRectangle(Pens.Red, 0, 0, pnl.Width - 1, pnl.Height - 1)
+                G.DrawRectangle(Pens.Red, 1, 1, pnl.Width - 3, pnl.Height - 3)
             End If
 
             ' The image is drawn as a centred square of bm.Height per side; a 24-pixel image on a
             ' 30-pixel panel starts at (3,3). The division gives a Double, and converting it to
             ' Integer rounds to even. An odd gap of 7 gives 3.5, which becomes 4.
             G.DrawImage(bm, New Rectangle((pnl.Width - bm.Height) / 2, (pnl.Height - bm.Height) / 2, bm.Height, bm.Height), 0, 0, bm.Height, bm.Height, GraphicsUnit.Pixel, imgAttr)
+            imgAttr.Dispose()
+            bm.Dispose()
 
         End If
         gr.DrawImage(B, 0, 0)
+        G.Dispose()
+        B.Dispose()
 
     End Sub
 

@@ -394,7 +394,13 @@ Keys.Down, Keys.Right, Keys.Left
                 Finally
                     Cursor.Current = Cursors.Default
                 End Try
-            Else
+            ElseIf radio.Mode = RadioMode.Discoverable Then
+                'Mode should be "connectable" again; turning the radio off unchecks the box too
+                Try
+                    radio.Mode = RadioMode.Connectable
+                Catch ex As Exception
+                    MsgBox(ex.Message, vbOKOnly Or MsgBoxStyle.Critical, "Error")
+                End Try
             End If
         End If
     End Sub

@@ -61,6 +61,9 @@ Public Class BTGameTests
         Assert.True(f.menuBT.Enabled And f.mnuBTAccept.Enabled And f.mnuBTAccept.Checked And f.checkboxDiscoverable.Enabled)
         f.checkboxDiscoverable.CheckState = CheckState.Checked
         Assert.Equal(RadioMode.Discoverable, BluetoothRadio.PrimaryRadio.Mode)
+        f.checkboxDiscoverable.CheckState = CheckState.Unchecked
+        Assert.Equal(RadioMode.Connectable, BluetoothRadio.PrimaryRadio.Mode)
+        f.checkboxDiscoverable.CheckState = CheckState.Checked
         f.checkboxOnBT.CheckState = CheckState.Unchecked
         Assert.Equal(RadioMode.PowerOff, BluetoothRadio.PrimaryRadio.Mode)
         Assert.False(f.menuBT.Enabled Or f.mnuBTAccept.Enabled Or f.checkboxDiscoverable.Enabled)
@@ -101,6 +104,14 @@ Public Class BTGameTests
         gammaRadio.Stop()
         Assert.Equal("Pawn", BoardOf(f).getPieceType(6, 3))
 
+        'A move that can't be sent is taken back, and leaves no history entry for undo.
+        Dim history As Collection = CType(Field(f, "history"), Collection), entries As Integer = history.Count
+        betaRadio.Stop()
+        Answer("OK")
+        Play(f, "d7d6")
+        Assert.Equal(entries, history.Count)
+        Assert.Equal("Black(You) to move.", f.TaskLabel.Text)
+
         Answer("No")
         f.mnuBTAccept.PerformClick()
         Assert.False(f.mnuBTAccept.Checked)
@@ -120,6 +131,18 @@ Public Class BTGameTests
     End Sub
 
     <Fact>
+    Public Sub AConnectionDroppedBeforeItsMessageIsNotTakenForTheLastMessage()
+        Answer("No", "OK", "Yes")
+        Send(Beta, Id(1, 1, 1, 0) & "beta")
+        Assert.Equal(Id(3, 3, 3, 3) & "alpha", Receive(betaRadio))
+        Using c As New TcpClient()
+            c.Connect(IPAddress.Loopback, CInt(Alpha))
+        End Using
+        Send(Beta, Id(1, 1, 1, 1) & "beta")
+        Assert.Equal(Id(1, 2, 1, 1) & "alpha", Receive(betaRadio))
+    End Sub
+
+    <Fact>
     Public Sub InviterPicksTheDeviceAndIsToldTheAnswer()
         Dim told As New List(Of String)
         Dim pick As Func(Of String, Action(Of Form)) = Function(address) Sub(w)
@@ -132,7 +155,7 @@ Public Class BTGameTests
                                     End Sub
         Answer(pick("00000000C3A9"), ok)
         f.mnuBTWhite.PerformClick()
-        Assert.Equal({"BT Chess"}, told)
+        Assert.Equal({"BTChess"}, told) 'the program's name titles "Error establishing contact", shown once every try failed
 
         Answer(pick(Beta.ToString("X")), ok)
         f.mnuBTWhite.PerformClick()
