@@ -16,7 +16,7 @@ Partial Public Class Form1
         PanelBoard.Enabled = True
         Dim lastMove As BTChess.Move
         ' history is a 1-based VB Collection, so Item(Count) is the newest entry. It must not be
-        ' empty here; btnUndo is disabled once the last entry is gone.
+        ' empty here; mnuUndo is disabled once the last entry is gone.
         lastMove = history.Item(history.Count)
         ' Cleared before the turn toggles so the label no longer carries the check prefix.
         InCheckString = ""
@@ -128,7 +128,7 @@ Partial Public Class Form1
         End If
         ' Keeps undoMove from being reached with an empty history, where Item(Count) would fail.
         If history.Count = 0 Then
-            btnUndo.Enabled = False
+            mnuUndo.Enabled = False
         End If
     End Sub
 
@@ -272,7 +272,7 @@ Partial Public Class Form1
                     End If
                     ' Undo is offered only in local games, and only when undoAllowed is set.
                     If undoAllowed = True And IsBluetoothGame = False Then
-                        btnUndo.Enabled = True
+                        mnuUndo.Enabled = True
                     End If
                     ' When movePiece returns False the move did not happen, and turn stays with
                     ' the same side. After a BT move the board waits disabled for the reply.
@@ -342,7 +342,7 @@ Partial Public Class Form1
                         history.Add(New BTChess.Move(beforeRow, beforeCol, row, col, board.getPieceType(beforeRow, beforeCol), board.getPieceType(beforeRow, beforeCol), board.getPieceType(row, col), turn, board.getPieceMoveCount(row, col), False))
                     End If
                     If undoAllowed = True And IsBluetoothGame = False Then
-                        btnUndo.Enabled = True
+                        mnuUndo.Enabled = True
                     End If
                     If (movePiece(beforeRow, beforeCol, row, col) = True) Then
                         toggleTurn()

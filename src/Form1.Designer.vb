@@ -6,15 +6,15 @@ Partial Public Class Form1
     'Do not modify it using the code editor.
     Private Sub InitializeComponent()
         Me.MainMenu1 = New System.Windows.Forms.MainMenu
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
-        Me.MenuItem3 = New System.Windows.Forms.MenuItem
+        Me.mnuQuit = New System.Windows.Forms.MenuItem
+        Me.mnuMenu = New System.Windows.Forms.MenuItem
         Me.mnuResume = New System.Windows.Forms.MenuItem
-        Me.MenuItem4 = New System.Windows.Forms.MenuItem
+        Me.mnuNewGame = New System.Windows.Forms.MenuItem
         Me.menuBT = New System.Windows.Forms.MenuItem
         Me.mnuBTWhite = New System.Windows.Forms.MenuItem
         Me.mnuBTBlack = New System.Windows.Forms.MenuItem
         Me.mnuSolo = New System.Windows.Forms.MenuItem
-        Me.btnUndo = New System.Windows.Forms.MenuItem
+        Me.mnuUndo = New System.Windows.Forms.MenuItem
         Me.mnuSwitchBoard = New System.Windows.Forms.MenuItem
         Me.mnuShowCursor = New System.Windows.Forms.MenuItem
         Me.MenuItem2 = New System.Windows.Forms.MenuItem
@@ -95,42 +95,42 @@ Partial Public Class Form1
         Me.panelBT = New System.Windows.Forms.Panel
         Me.checkboxOnBT = New System.Windows.Forms.CheckBox
         Me.checkboxDiscoverable = New System.Windows.Forms.CheckBox
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.labelBTDevice = New System.Windows.Forms.Label
         Me.labelSplash3 = New System.Windows.Forms.Label
         Me.labelSplash1 = New System.Windows.Forms.Label
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem1)
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem3)
+        Me.MainMenu1.MenuItems.Add(Me.mnuQuit)
+        Me.MainMenu1.MenuItems.Add(Me.mnuMenu)
         '
-        'MenuItem1
+        'mnuQuit
         '
-        Me.MenuItem1.Text = "Quit"
+        Me.mnuQuit.Text = "Quit"
         '
-        'MenuItem3
+        'mnuMenu
         '
-        Me.MenuItem3.MenuItems.Add(Me.mnuResume)
-        Me.MenuItem3.MenuItems.Add(Me.MenuItem4)
-        Me.MenuItem3.MenuItems.Add(Me.btnUndo)
-        Me.MenuItem3.MenuItems.Add(Me.mnuSwitchBoard)
-        Me.MenuItem3.MenuItems.Add(Me.mnuShowCursor)
-        Me.MenuItem3.MenuItems.Add(Me.MenuItem2)
-        Me.MenuItem3.MenuItems.Add(Me.mnuBTAccept)
-        Me.MenuItem3.MenuItems.Add(Me.MenuItem5)
-        Me.MenuItem3.MenuItems.Add(Me.mnuAbout)
-        Me.MenuItem3.Text = "Menu"
+        Me.mnuMenu.MenuItems.Add(Me.mnuResume)
+        Me.mnuMenu.MenuItems.Add(Me.mnuNewGame)
+        Me.mnuMenu.MenuItems.Add(Me.mnuUndo)
+        Me.mnuMenu.MenuItems.Add(Me.mnuSwitchBoard)
+        Me.mnuMenu.MenuItems.Add(Me.mnuShowCursor)
+        Me.mnuMenu.MenuItems.Add(Me.MenuItem2)
+        Me.mnuMenu.MenuItems.Add(Me.mnuBTAccept)
+        Me.mnuMenu.MenuItems.Add(Me.MenuItem5)
+        Me.mnuMenu.MenuItems.Add(Me.mnuAbout)
+        Me.mnuMenu.Text = "Menu"
         '
         'mnuResume
         '
         Me.mnuResume.Enabled = False
         Me.mnuResume.Text = "Resume Game"
         '
-        'MenuItem4
+        'mnuNewGame
         '
-        Me.MenuItem4.MenuItems.Add(Me.menuBT)
-        Me.MenuItem4.MenuItems.Add(Me.mnuSolo)
-        Me.MenuItem4.Text = "New Game"
+        Me.mnuNewGame.MenuItems.Add(Me.menuBT)
+        Me.mnuNewGame.MenuItems.Add(Me.mnuSolo)
+        Me.mnuNewGame.Text = "New Game"
         '
         'menuBT
         '
@@ -151,10 +151,10 @@ Partial Public Class Form1
         '
         Me.mnuSolo.Text = "Solo Game"
         '
-        'btnUndo
+        'mnuUndo
         '
-        Me.btnUndo.Enabled = False
-        Me.btnUndo.Text = "Undo Move"
+        Me.mnuUndo.Enabled = False
+        Me.mnuUndo.Text = "Undo Move"
         '
         'mnuSwitchBoard
         '
@@ -754,7 +754,7 @@ Partial Public Class Form1
         Me.panelBT.BackColor = System.Drawing.SystemColors.Info
         Me.panelBT.Controls.Add(Me.checkboxOnBT)
         Me.panelBT.Controls.Add(Me.checkboxDiscoverable)
-        Me.panelBT.Controls.Add(Me.Label1)
+        Me.panelBT.Controls.Add(Me.labelBTDevice)
         Me.panelBT.Location = New System.Drawing.Point(1, 1)
         Me.panelBT.Size = New System.Drawing.Size(166, 78)
         '
@@ -771,12 +771,12 @@ Partial Public Class Form1
         Me.checkboxDiscoverable.Size = New System.Drawing.Size(136, 20)
         Me.checkboxDiscoverable.Text = "Make ""Discoverable"""
         '
-        'Label1
+        'labelBTDevice
         '
-        Me.Label1.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold)
-        Me.Label1.Location = New System.Drawing.Point(8, 8)
-        Me.Label1.Size = New System.Drawing.Size(MAX_MESSAGE_SIZE, 16)
-        Me.Label1.Text = "Bluetooth Device:"
+        Me.labelBTDevice.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.labelBTDevice.Location = New System.Drawing.Point(8, 8)
+        Me.labelBTDevice.Size = New System.Drawing.Size(MAX_MESSAGE_SIZE, 16)
+        Me.labelBTDevice.Text = "Bluetooth Device:"
         '
         'labelSplash3
         '

@@ -14,7 +14,7 @@ Partial Public Class Form1
     'The following are the "cursor" variables:
 
 #Region "  BT Menu Items  "
-    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBTBlack.Click, mnuBTWhite.Click
+    Private Sub mnuBTGame_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBTBlack.Click, mnuBTWhite.Click
         If GameInProgress = True Then
             If MsgBox("Abandon current game in progress?", vbYesNo Or vbQuestion, "Confirm") = vbNo Then Exit Sub
         End If

@@ -278,7 +278,7 @@ Partial Public Class Form1
         End If
     End Function
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub mnuQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuQuit.Click
         If GameInProgress Then
             Dim response As MsgBoxResult = MsgBox("Abandon current game in progress and Quit BT CHess?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Confirm")
             If response = MsgBoxResult.No Then
@@ -810,7 +810,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub btnUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUndo.Click
+    Private Sub mnuUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUndo.Click
         If highlightOn = True Then
             unhighlightClickedPiece(beforeRow, beforeCol, board.getPieceType(beforeRow, beforeCol))
             highlightOn = False

@@ -52,7 +52,7 @@ Partial Public Class Form1
         InCheckString = ""
         ToggleView = False
         ReDim HighlightedCell(7, 7)
-        btnUndo.Enabled = False
+        mnuUndo.Enabled = False
         mnuResume_Click(Nothing, Nothing)
 
         If IsPlayingWhite Then

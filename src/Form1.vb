@@ -49,7 +49,7 @@ Partial Public Class Form1
     Private Const MAX_TRIES As Integer = 5
     Private ServiceName As System.Guid
 
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuQuit As System.Windows.Forms.MenuItem
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
     Friend WithEvents mnuShowCursor As System.Windows.Forms.MenuItem
     Friend WithEvents PanelTaskBar As System.Windows.Forms.Panel
@@ -113,9 +113,9 @@ Partial Public Class Form1
     Friend WithEvents Panel63 As System.Windows.Forms.Panel
     Friend WithEvents PanelBoard As System.Windows.Forms.Panel
     Friend WithEvents Panel18 As System.Windows.Forms.Panel
-    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
-    Friend WithEvents btnUndo As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuMenu As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuUndo As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuNewGame As System.Windows.Forms.MenuItem
     Friend WithEvents TaskBarBody As System.Windows.Forms.Panel
     Friend WithEvents mnuSwitchBoard As System.Windows.Forms.MenuItem
     Friend WithEvents Panel19 As System.Windows.Forms.Panel
@@ -138,7 +138,7 @@ Partial Public Class Form1
     Friend WithEvents Panel21 As System.Windows.Forms.Panel
     Friend WithEvents checkboxOnBT As System.Windows.Forms.CheckBox
     Friend WithEvents checkboxDiscoverable As System.Windows.Forms.CheckBox
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents labelBTDevice As System.Windows.Forms.Label
     Friend WithEvents Panel29 As System.Windows.Forms.Panel
     Friend WithEvents Panel22 As System.Windows.Forms.Panel
     Friend WithEvents labelSplash3 As System.Windows.Forms.Label

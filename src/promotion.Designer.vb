@@ -5,36 +5,36 @@ Partial Public Class promotion
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         MyBase.Dispose(disposing)
     End Sub
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents labelPromote As System.Windows.Forms.Label
     Friend WithEvents RadioQueen As System.Windows.Forms.CheckBox
     Friend WithEvents RadioRook As System.Windows.Forms.CheckBox
     Friend WithEvents RadioKnight As System.Windows.Forms.CheckBox
     Friend WithEvents RadioBishop As System.Windows.Forms.CheckBox
-    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents panelPieces As System.Windows.Forms.Panel
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuOK As System.Windows.Forms.MenuItem
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.Panel1 = New System.Windows.Forms.Panel
+        Me.panelPieces = New System.Windows.Forms.Panel
         Me.RadioQueen = New System.Windows.Forms.CheckBox
         Me.RadioRook = New System.Windows.Forms.CheckBox
         Me.RadioKnight = New System.Windows.Forms.CheckBox
         Me.RadioBishop = New System.Windows.Forms.CheckBox
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.labelPromote = New System.Windows.Forms.Label
         Me.MainMenu1 = New System.Windows.Forms.MainMenu
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
+        Me.mnuOK = New System.Windows.Forms.MenuItem
         '
-        'Panel1
+        'panelPieces
         '
-        Me.Panel1.BackColor = System.Drawing.SystemColors.Info
-        Me.Panel1.Controls.Add(Me.RadioQueen)
-        Me.Panel1.Controls.Add(Me.RadioRook)
-        Me.Panel1.Controls.Add(Me.RadioKnight)
-        Me.Panel1.Controls.Add(Me.RadioBishop)
-        Me.Panel1.Location = New System.Drawing.Point(16, 32)
-        Me.Panel1.Size = New System.Drawing.Size(80, 104)
+        Me.panelPieces.BackColor = System.Drawing.SystemColors.Info
+        Me.panelPieces.Controls.Add(Me.RadioQueen)
+        Me.panelPieces.Controls.Add(Me.RadioRook)
+        Me.panelPieces.Controls.Add(Me.RadioKnight)
+        Me.panelPieces.Controls.Add(Me.RadioBishop)
+        Me.panelPieces.Location = New System.Drawing.Point(16, 32)
+        Me.panelPieces.Size = New System.Drawing.Size(80, 104)
         '
         'RadioQueen
         '
@@ -62,28 +62,28 @@ Partial Public Class promotion
         Me.RadioBishop.Size = New System.Drawing.Size(64, 16)
         Me.RadioBishop.Text = "Bishop"
         '
-        'Label1
+        'labelPromote
         '
-        Me.Label1.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold)
-        Me.Label1.Location = New System.Drawing.Point(3, 8)
-        Me.Label1.Size = New System.Drawing.Size(141, 21)
-        Me.Label1.Text = "Promote Pawn to:"
-        Me.Label1.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.labelPromote.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold)
+        Me.labelPromote.Location = New System.Drawing.Point(3, 8)
+        Me.labelPromote.Size = New System.Drawing.Size(141, 21)
+        Me.labelPromote.Text = "Promote Pawn to:"
+        Me.labelPromote.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem1)
+        Me.MainMenu1.MenuItems.Add(Me.mnuOK)
         '
-        'MenuItem1
+        'mnuOK
         '
-        Me.MenuItem1.Text = "OK"
+        Me.mnuOK.Text = "OK"
         '
         'promotion
         '
         Me.BackColor = System.Drawing.SystemColors.Info
         Me.ClientSize = New System.Drawing.Size(240, 268)
-        Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.Panel1)
+        Me.Controls.Add(Me.labelPromote)
+        Me.Controls.Add(Me.panelPieces)
         Me.Menu = Me.MainMenu1
         Me.Text = "Promotion"
 

@@ -15,19 +15,19 @@ Partial Public Class promotion
     Private Sub promotion_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Centers the panel in the client area. With the designed 240x268 area and an 80x104
         ' panel, this gives Left 80 and Top 82.
-        Panel1.Left = CInt((Me.ClientSize.Width - Panel1.Width) / 2)
-        Panel1.Top = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
+        panelPieces.Left = CInt((Me.ClientSize.Width - panelPieces.Width) / 2)
+        panelPieces.Top = CInt((Me.ClientSize.Height - panelPieces.Height) / 2)
         ' Focusing Queen also checks it through its GotFocus handler, so Queen is selected when
         ' the form opens.
         RadioQueen.Focus()
         ' This must follow the panel's placement, because the label sits above it. With the
         ' designed sizes, 82 - 21 * 1.25 = 55.75, which rounds to 56.
-        Label1.Top = CInt(Panel1.Top - (Label1.Height * 1.25))
-        Label1.Left = CInt((Me.ClientSize.Width - Label1.Width) / 2)
+        labelPromote.Top = CInt(panelPieces.Top - (labelPromote.Height * 1.25))
+        labelPromote.Left = CInt((Me.ClientSize.Width - labelPromote.Width) / 2)
 
 
     End Sub
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub mnuOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOK.Click
         ' Closing the form leaves the player's choice in the boxes' Checked states.
         Me.Close()
     End Sub

@@ -64,14 +64,14 @@ Public Class SoloGameTests
                       Dim p As promotion = CType(w, promotion)
                       p.RadioQueen.Checked = False
                       p.RadioKnight.Checked = True
-                      p.MenuItem1.PerformClick()
+                      p.mnuOK.PerformClick()
                   End Sub)
         Play(f, "b7a8")
         Assert.Equal("Knight", BoardOf(f).getPieceType(7, 0))
         Assert.Equal("white", BoardOf(f).getPieceColor(7, 0))
         Assert.Equal("Black(Local) to move.", f.TaskLabel.Text)
 
-        f.btnUndo.PerformClick()
+        f.mnuUndo.PerformClick()
         Assert.Equal("Pawn", BoardOf(f).getPieceType(6, 1))
         Assert.Equal("white", BoardOf(f).getPieceColor(6, 1))
         Assert.Equal("Rook", BoardOf(f).getPieceType(7, 0))
@@ -98,25 +98,25 @@ Public Class SoloGameTests
     <Fact>
     Public Sub UndoTakesBackCapturesAndCastlingUntilNothingIsLeft()
         f.mnuSolo.PerformClick()
-        Assert.False(f.btnUndo.Enabled)
+        Assert.False(f.mnuUndo.Enabled)
         Play(f, "e2e4 d7d5 e4d5")
-        f.btnUndo.PerformClick()
+        f.mnuUndo.PerformClick()
         Assert.Equal("black", BoardOf(f).getPieceColor(4, 3))
         Assert.Equal("white", BoardOf(f).getPieceColor(3, 4))
         Assert.Equal("White(You) to move.", f.TaskLabel.Text)
 
         Play(f, "g1f3 b8c6 f1c4 g8f6 e1g1")
         Assert.Equal("Rook", BoardOf(f).getPieceType(0, 5))
-        f.btnUndo.PerformClick()
+        f.mnuUndo.PerformClick()
         Assert.Equal("King", BoardOf(f).getPieceType(0, 4))
         Assert.Equal("Rook", BoardOf(f).getPieceType(0, 7))
         Assert.Null(BoardOf(f).getPieceType(0, 5))
         Assert.Equal("White(You) to move.", f.TaskLabel.Text)
 
         For i As Integer = 1 To 6
-            f.btnUndo.PerformClick()
+            f.mnuUndo.PerformClick()
         Next
-        Assert.False(f.btnUndo.Enabled)
+        Assert.False(f.mnuUndo.Enabled)
         Assert.Equal(New Board().getBoardData(), BoardOf(f).getBoardData())
     End Sub
 
@@ -167,10 +167,10 @@ Public Class SoloGameTests
     <Fact>
     Public Sub QuitAsksAndYesCloses()
         Answer("No")
-        f.MenuItem1.PerformClick()
+        f.mnuQuit.PerformClick()
         Assert.True(f.Visible)
         Answer("Yes")
-        f.MenuItem1.PerformClick()
+        f.mnuQuit.PerformClick()
         Assert.True(f.IsDisposed)
     End Sub
 End Class
