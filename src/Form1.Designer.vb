@@ -775,7 +775,7 @@ Partial Public Class Form1
         '
         Me.labelBTDevice.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold)
         Me.labelBTDevice.Location = New System.Drawing.Point(8, 8)
-        Me.labelBTDevice.Size = New System.Drawing.Size(MAX_MESSAGE_SIZE, 16)
+        Me.labelBTDevice.Size = New System.Drawing.Size(128, 16)
         Me.labelBTDevice.Text = "Bluetooth Device:"
         '
         'labelSplash3

@@ -235,7 +235,7 @@ Partial Public Class Form1
 
     Private Function DenyInvitation(ByVal msg As String) As Boolean
 
-        If sendMessage(5, System.Text.Encoding.Unicode.GetBytes(msg), msg.Length * 2) Then
+        If sendMessage(MAX_TRIES, System.Text.Encoding.Unicode.GetBytes(msg), msg.Length * 2) Then
             Return True
         Else
             Return False
@@ -244,7 +244,7 @@ Partial Public Class Form1
 
     Private Function AcceptInvitation(ByVal msg As String) As Boolean
 
-        If sendMessage(5, System.Text.Encoding.Unicode.GetBytes(msg), msg.Length * 2) Then
+        If sendMessage(MAX_TRIES, System.Text.Encoding.Unicode.GetBytes(msg), msg.Length * 2) Then
             Return True
         Else
             Return False
@@ -253,7 +253,7 @@ Partial Public Class Form1
 
     Private Function InviteToPlay(ByVal msg As String) As Boolean
 
-        If sendMessage(5, System.Text.Encoding.Unicode.GetBytes(msg), msg.Length * 2) Then
+        If sendMessage(MAX_TRIES, System.Text.Encoding.Unicode.GetBytes(msg), msg.Length * 2) Then
             Return True
         Else
             Return False
@@ -266,7 +266,7 @@ Partial Public Class Form1
         Me.TaskLabel.Text = "Sending move..."
         Me.TaskLabel.Refresh()
 
-        If sendMessage(5, System.Text.Encoding.Unicode.GetBytes(msg), msg.Length * 2) Then
+        If sendMessage(MAX_TRIES, System.Text.Encoding.Unicode.GetBytes(msg), msg.Length * 2) Then
             Me.TaskLabel.Text = "Sending move... DONE."
             Me.TaskLabel.Refresh()
             Return True
