@@ -301,7 +301,6 @@ Partial Public Class Form1
                                                 board.getPieceType(beforeRow, beforeCol))
                         enableBoard()
                     End If
-                    'ANALYZE----------------------
                     AnalyzePreviousMove()
                 Else
                     If ShowCursor Then
@@ -366,7 +365,6 @@ Partial Public Class Form1
                                                 board.getPieceType(beforeRow, beforeCol))
                         enableBoard()
                     End If
-                    'ANALYZE----------------------
                     AnalyzePreviousMove()
                 Else
                     If ShowCursor Then
@@ -722,6 +720,6 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub DrawImage(ByVal index As Integer, ByVal bmp As Bitmap)
         SetBitmap = bmp
-        Call (CType(GUISquares.Item(index + 1), Panel)).Refresh()
+        CType(GUISquares.Item(index + 1), Panel).Refresh()
     End Sub
 End Class

@@ -1,8 +1,5 @@
 Option Explicit On
 
-Imports System.Runtime.InteropServices
-
-Imports System.Data.SqlClient
 Imports InTheHand.Net.Sockets
 Imports InTheHand.Net
 Imports InTheHand.Net.Bluetooth
@@ -10,8 +7,6 @@ Imports InTheHand.Net.Bluetooth
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
-
-    'The following are the "cursor" variables:
 
 #Region "  BT Menu Items  "
     Private Sub mnuBTGame_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBTBlack.Click, mnuBTWhite.Click
@@ -253,7 +248,7 @@ Partial Public Class Form1
             Select Case e.KeyCode
                 Case Keys.Enter, Keys.D5 'The first key in the switch statement MUST be Keys.Enter. If (let's say) Keys.Up comes first
                     'then the new cursor position will still be adjusted and captured for the above. Also, I assume that disabling of "Square Selection"
-                    '(i.e. clicking without Computer.turn, while i.e., it's Black's Computer.turn and a White piece is clicked to see the open Computer.turn)
+                    '(i.e. clicking out of turn, while i.e., it's Black's turn and a White piece is clicked to see its open moves)
                     'is taken care of in handleClick.
                     If Not IsBluetoothGame = True Or (IsPlayingWhite = True And turn = "white") Or (IsPlayingWhite = False And turn = "black") Then
                         handleClick(CurRow, CurCol)
@@ -307,18 +302,17 @@ Keys.Down, Keys.Right, Keys.Left
         'If DeviceAddress = 000000000001, computer is client - other computer is "server."
 
         Dim selectDeviceDiag As New InTheHand.Net.Forms.SelectBluetoothDeviceDialog
-        Dim selectResult As MsgBoxResult
+        Dim selectResult As DialogResult
 
         selectDeviceDiag.ShowAuthenticated = True
         selectDeviceDiag.ShowRemembered = True
 
         selectResult = selectDeviceDiag.ShowDialog()
 
-        If selectResult = MsgBoxResult.Ok Then
+        If selectResult = DialogResult.OK Then
             BTOpponent = selectDeviceDiag.SelectedDevice.DeviceAddress
             InviteToPlay(BinaryStringColor(If(toPlayWhite, 1, 0)) & _
                         BluetoothRadio.PrimaryRadio.Name)
-        Else
         End If
     End Sub
 

@@ -5,15 +5,10 @@ Imports System.Net.Sockets
 Imports InTheHand.Net
 Imports InTheHand.Net.Sockets
 Imports InTheHand.Net.Bluetooth
-Imports InTheHand.Forms
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-
-    '----------------------------------
-
- 
     Private Function sendMessage(ByVal NumRetries As Integer, ByVal Buffer() As Byte, ByVal BufferLen As Integer) As Boolean
         Dim btClient As BluetoothClient = Nothing
 
@@ -29,7 +24,6 @@ Partial Public Class Form1
                 If RetryCnt >= NumRetries Then
                     Throw SockEx
                 End If
-                '*********************************************************
             End Try
             RetryCnt += 1
         Loop While btClient Is Nothing And RetryCnt < NumRetries
@@ -753,8 +747,7 @@ Partial Public Class Form1
 
 
         If IsBluetoothGame Then
-            If sendMove(beforeRow, beforeCol, afterRow, afterCol) Then
-            Else
+            If Not sendMove(beforeRow, beforeCol, afterRow, afterCol) Then
                 Return False
             End If
         End If
@@ -798,9 +791,6 @@ Partial Public Class Form1
     End Function
 
     Public Sub setImage(ByVal row As Integer, ByVal col As Integer, ByVal type As String)
-        If turn = "white" Then
-        Else
-        End If
         CType(GUISquares.Item((row * 8) + col + 1), Panel).Refresh()
     End Sub
 
