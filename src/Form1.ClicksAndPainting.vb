@@ -5,9 +5,6 @@ Imports InTheHand.Net.Bluetooth
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-#End Region
-
 
     Private Sub undoMove()
         ' Cleared first because toggleTurn does nothing while IsEndOfGame is set. The flips below
